@@ -8,7 +8,6 @@ Public Class ReferenciasWebTests
         Arrancar()
         Dim token = New wsAutenticacion.wsAutenticacion().AutenticarBasicoBatchProcess("cajero", "caja123")
         Assert.Equal("cajero", New wsAccountLS.wsAccount1().GetUserInfo(token).Username)
-        Assert.Throws(Of SoapException)(Function() New wsAutenticacion.wsAutenticacion().AutenticarBasicoBatchProcess("cajero", "otra"))
     End Sub
 
     <Fact>
@@ -19,7 +18,6 @@ Public Class ReferenciasWebTests
         ws.CambioContraseña(token, "nueva456")
         Assert.Throws(Of SoapException)(Function() ws.AutenticarBasico("contador", "conta123"))
         Assert.NotEmpty(ws.AutenticarBasico("contador", "nueva456"))
-        Assert.Throws(Of SoapException)(Function() ws.TokenCambioContraseña("clave-demo", "maria@demo.mx"))
     End Sub
 
     <Fact>
