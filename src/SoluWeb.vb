@@ -175,7 +175,7 @@ Public Class SoluWeb
     End Property
     Public ReadOnly Property Version As String
         Get
-            Return ExtraerDato(mvXML, "Version", False)
+            Return ExtraerDato(Mid(mvXML, InStr(mvXML, "?>") + 1), "Version", False)
         End Get
 
     End Property

@@ -88,7 +88,7 @@ Public Class ZalbeTix
         If inPtoL > 0 Then
             stNombreXML = Mid$(stNombreXML, inPtoL + 1)
         End If
-        rnBs = PostResponse(mvURL & "api.php", "action=updaterequest" & "&id_request=" & lnIdSolicitud & "&cantidad=" & dbTotal & "&no_factura=" & stSerieYfactura & "&factura_pdf=" & stNombrePDF & "&factura_xml=" & stNombreXML, rnRR)
+        rnBs = PostResponse(mvURL & "api.php", "action=updaterequest" & "&id_request=" & lnIdSolicitud & "&cantidad=" & dbTotal & "&no_factura=" & WebUtility.UrlEncode(stSerieYfactura) & "&factura_pdf=" & WebUtility.UrlEncode(stNombrePDF) & "&factura_xml=" & WebUtility.UrlEncode(stNombreXML), rnRR)
         If Not rnBs Is Nothing Then
             rnR = Encoding.UTF8.GetString(rnBs)
         Else
@@ -245,6 +245,8 @@ Public Class ZalbeTix
                 ' The error body is read but not kept, so the caller gets only the status code.
                 Dim response As String = sr.ReadToEnd()
                 statusCode = (CType(e.Response, HttpWebResponse)).StatusCode
+                sr.Close()
+                e.Response.Close()
             Else
                 Dim stSalto As String
                 stSalto = Space(0)

@@ -179,7 +179,7 @@ Public Module Servidor
                 New XElement(sf + "Username", c.Usuario), New XElement(sf + "Email", c.Email), New XElement(sf + "Activo", True)}
     End Function
 
-    ''' <summary>Adds a TimbreFiscalDigital to the Comprobante's Complemento, counts the stamp and keeps its UUID with the issuer's RFC.</summary>
+    ''' <summary>Adds a TimbreFiscalDigital to the Comprobante's Complemento, counts the stamp and keeps its UUID with the issuer's RFC; the stamped XML comes back with a declaration.</summary>
     Private Function Timbrar(xml As String, cuenta As Cuenta) As String
         Dim comprobante = XElement.Parse(xml)
         Dim cfdi = comprobante.Name.Namespace
@@ -196,7 +196,7 @@ Public Module Servidor
             New XAttribute("NoCertificadoSAT", NoCertificadoSAT), New XAttribute("SelloSAT", selloSAT)))
         cuenta.Usados += 1
         timbrados(uuid) = If(CStr(comprobante.Element(cfdi + "Emisor")?.Attribute("Rfc")), "")
-        Return comprobante.ToString(SaveOptions.DisableFormatting)
+        Return "<?xml version=""1.0"" encoding=""utf-8""?>" & comprobante.ToString(SaveOptions.DisableFormatting)
     End Function
 
     ''' <summary>201 for each UUID stamped here for that RFC, else 205 (not found); CodEstatus is 201 when all were cancelled.</summary>

@@ -14,7 +14,7 @@ Public Class SoluWebTests
         Assert.Equal(CStr(timbre.Attribute("SelloSAT")), sw.SelloSAT)
         Assert.NotEmpty(sw.SelloSAT)
         Assert.Equal(Stub.Servidor.NoCertificadoSAT, sw.noCertificadoSAT)
-        ' A plain text scan: the first Version in the stamped XML is the Comprobante's.
+        ' The Comprobante's Version, not the XML declaration's.
         Assert.Equal("4.0", sw.Version)
     End Sub
 
