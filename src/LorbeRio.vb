@@ -4,9 +4,7 @@ Public Class LorbeRio
     ''' </summary>
     Public ReadOnly Property Version() As String
         Get
-            Dim rnOut As String
-            rnOut = "13"
-            Return rnOut
+            Return "13"
         End Get
     End Property
 End Class

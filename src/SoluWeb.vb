@@ -210,7 +210,7 @@ Public Class SoluWeb
                 lkeyBase64 = System.Convert.ToBase64String(larrFilesKey)
 
                 ' The service takes an array of UUIDs; this call always cancels exactly one.
-                lUUIDs = New [String](0) {}
+                lUUIDs = New String(0) {}
                 lUUIDs(0) = stUUID
 
                 IdSession.Url = mvURL & "Cancelacion/wsCancelacion.asmx"
@@ -231,7 +231,6 @@ Public Class SoluWeb
         ' wsAccount1 keeps the endpoint from its settings; the URL property is not applied to
         ' account calls.
         objReader = New wsAccountLS.wsAccount1()
-        objResult = New wsAccountLS.Usuario
 
         If Autenticacion() Then
             Try
@@ -254,7 +253,6 @@ Public Class SoluWeb
         Dim objResultData As wsAccountLS.SaldoCliente
         Dim blOK As Boolean = True
         If Autenticacion() Then
-            objResultData = New wsAccountLS.SaldoCliente
             objReader = New wsAccountLS.wsAccount1
             Try
                 ' Nothing goes out as a nil idUser element.
@@ -284,7 +282,7 @@ Public Class SoluWeb
                 mvXML = Obj.TimbrarXML(stXML, mvToken)
             Catch ex As Exception
                 blOK = False
-                mvTextoError = ex.Message.ToString()
+                mvTextoError = ex.Message
                 ' An exception with a blank message is reported as "Error al timbrar", so
                 ' TextoError is not empty after a stamping failure.
                 If mvTextoError.Trim = Space(0) Then

@@ -16,9 +16,7 @@ Public Class ZalbeTix
 
     Public ReadOnly Property Codigorespuesta() As String
         Get
-            Dim rnOut As String
-            rnOut = mvCodigoRespuesta
-            Return rnOut
+            Return mvCodigoRespuesta
         End Get
     End Property
 
@@ -237,19 +235,16 @@ Public Class ZalbeTix
             response_stream.Close()
             response.Close()
             statusCode = HttpStatusCode.OK
-        Catch ex As WebException
-            Dim e As WebException = CType(ex, WebException)
+        Catch e As WebException
             If e.Response IsNot Nothing Then
                 response_stream = e.Response.GetResponseStream()
                 Dim sr As New StreamReader(response_stream)
                 ' The error body is read but not kept, so the caller gets only the status code.
                 Dim response As String = sr.ReadToEnd()
-                statusCode = (CType(e.Response, HttpWebResponse)).StatusCode
+                statusCode = CType(e.Response, HttpWebResponse).StatusCode
                 sr.Close()
                 e.Response.Close()
             Else
-                Dim stSalto As String
-                stSalto = Space(0)
                 statusCode = HttpStatusCode.ExpectationFailed
             End If
         Catch ex As Exception
