@@ -193,28 +193,28 @@ Public Class SoluWeb
                                 stPassword As String, stRFCemisor As String, stUUID As String) As Boolean
         Dim blOK As Boolean = True
         If Autenticacion() Then
-            Dim lserial As String
+            Dim lcerBase64 As String
             Dim larrFilesCer As Byte()
             Dim larrFilesKey As Byte()
             Dim lUUIDs() As String
             Dim lkeyBase64 As String
-            Dim IdSession As wsCancelacion.wsCancelacion
+            Dim objCancelacion As wsCancelacion.wsCancelacion
             Try
-                IdSession = New wsCancelacion.wsCancelacion()
+                objCancelacion = New wsCancelacion.wsCancelacion()
                 larrFilesCer = System.IO.File.ReadAllBytes(stNombreArchivoCer)
                 larrFilesKey = System.IO.File.ReadAllBytes(stNombreArchivoKey)
 
                 ' Certificate and key files are sent as Base64 of their raw bytes. A missing or
                 ' unreadable file throws in the reads above, and its message becomes TextoError.
-                lserial = System.Convert.ToBase64String(larrFilesCer)
+                lcerBase64 = System.Convert.ToBase64String(larrFilesCer)
                 lkeyBase64 = System.Convert.ToBase64String(larrFilesKey)
 
                 ' The service takes an array of UUIDs; this call always cancels exactly one.
                 lUUIDs = New String(0) {}
                 lUUIDs(0) = stUUID
 
-                IdSession.Url = mvURL & "Cancelacion/wsCancelacion.asmx"
-                mvAcuseCancelacion = IdSession.CancelarCSD(lserial, lkeyBase64, stPassword, stRFCemisor, lUUIDs, mvToken)
+                objCancelacion.Url = mvURL & "Cancelacion/wsCancelacion.asmx"
+                mvAcuseCancelacion = objCancelacion.CancelarCSD(lcerBase64, lkeyBase64, stPassword, stRFCemisor, lUUIDs, mvToken)
 
             Catch ex As Exception
                 blOK = False

@@ -52,15 +52,15 @@ Public Class ZalbeTix
         Dim rnBs() As Byte
         Dim rnR As String
         Dim rnRR As HttpStatusCode
-        Dim lnParm As String
+        Dim stParametros As String
         ' Every field is URL-encoded, so "&" or "=" inside a value cannot split the form data.
-        lnParm = "&rfc=" & WebUtility.UrlEncode(RFC) & "&nombre=" & WebUtility.UrlEncode(Nombre) & "&atencion=" & WebUtility.UrlEncode(Atencion) & "&curp=" & WebUtility.UrlEncode(CURP) _
+        stParametros = "&rfc=" & WebUtility.UrlEncode(RFC) & "&nombre=" & WebUtility.UrlEncode(Nombre) & "&atencion=" & WebUtility.UrlEncode(Atencion) & "&curp=" & WebUtility.UrlEncode(CURP) _
                & "&email1=" & WebUtility.UrlEncode(Email1) & "&email2=" & WebUtility.UrlEncode(Email2) & "&telefono=" & WebUtility.UrlEncode(Telefono) _
                & "&calle=" & WebUtility.UrlEncode(Calle) & "&num_ext=" & WebUtility.UrlEncode(Num_ext) & "&num_int=" & WebUtility.UrlEncode(Num_int) & "&cp=" & WebUtility.UrlEncode(CP) _
                & "&referencia=" & WebUtility.UrlEncode(Referencia) & "&localidad=" & WebUtility.UrlEncode(Localidad) _
                & "&ciudad=" & WebUtility.UrlEncode(Ciudad) & "&estado=" & WebUtility.UrlEncode(Estado) & "&pais=" & WebUtility.UrlEncode(Pais)
         rnRR = HttpStatusCode.ExpectationFailed
-        rnBs = PostResponse(mvURL & "api.php", "action=addclient" & lnParm, rnRR)
+        rnBs = PostResponse(mvURL & "api.php", "action=addclient" & stParametros, rnRR)
         If Not rnBs Is Nothing Then
             rnR = Encoding.UTF8.GetString(rnBs)
         Else
